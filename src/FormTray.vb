@@ -709,7 +709,7 @@ NakitOdeme:
     Private Function FaturaNoBul(ByVal Metin As String)
         Dim FaturaNo As String = ""
         For i As Integer = 1 To Len(Metin)
-            If Mid(Metin, i, 3) = "FN" Then
+            If Mid(Metin, i, 2) = "FN" Then
                 For a As Integer = i + 3 To Len(Metin)
                     If IsNumeric(Mid(Metin, a, 1)) Then
                         FaturaNo = FaturaNo & Mid(Metin, a, 1)
@@ -865,7 +865,7 @@ NakitOdeme:
             Dim report As ZRepData = Nothing
 
             Try
-                dll.XReport()
+                dll.ZReport()
 
             Catch ex As Exception
                 lblDurum.Text = "Z Raporu alınamadı"

@@ -285,9 +285,9 @@ Public Class mdlAyar
         End Using
     End Sub
     Public Shared Sub Tablo_Olustur()
-        Dim dr = mdlGenel.GDRow("SELECT count(*) FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[ntbl_okc_Kayit]') AND type in (N'U')", mdlGenel.conn(False))
+        Dim dr = mdlGenel.GDRow("SELECT count(*) FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[belvonix_okc_Kayit]') AND type in (N'U')", mdlGenel.conn(False))
         If dr(0) = 0 Then
-            mdlGenel.Sorgu_Ozel("CREATE TABLE [dbo].[ntbl_okc_Kayit]( " & vbCr & " 	[uniq_num] [nvarchar](50) NOT NULL," & vbCr & "	[alisverisID] [char](20) NOT NULL," & vbCr & "	[KasaKodu] [numeric](4, 0) NULL," & vbCr & "	[Durum] [bit] NULL," & vbCr & "	[SeriNo] [nvarchar](50) NULL," & vbCr & "	[ZRepNo] [numeric](18, 0) NULL," & vbCr & "	[FisNo] [numeric](18, 0) NULL," & vbCr & "	[Tamamlandi] [bit] NOT NULL," & vbCr & "	[EkuNo] [numeric](18, 0) NULL," & vbCr & " [HareketTipi] [nvarchar](50) NULL" & vbCr & ") ON [PRIMARY]", mdlGenel.conn(False))
+            mdlGenel.Sorgu_Ozel("CREATE TABLE [dbo].[belvonix_okc_Kayit]( " & vbCr & " 	[uniq_num] [nvarchar](50) NOT NULL," & vbCr & "	[alisverisID] [char](20) NOT NULL," & vbCr & "	[KasaKodu] [numeric](4, 0) NULL," & vbCr & "	[Durum] [bit] NULL," & vbCr & "	[SeriNo] [nvarchar](50) NULL," & vbCr & "	[ZRepNo] [numeric](18, 0) NULL," & vbCr & "	[FisNo] [numeric](18, 0) NULL," & vbCr & "	[Tamamlandi] [bit] NOT NULL," & vbCr & "	[EkuNo] [numeric](18, 0) NULL," & vbCr & " [HareketTipi] [nvarchar](50) NULL" & vbCr & ") ON [PRIMARY]", mdlGenel.conn(False))
         End If
         dr = Nothing
         dr = mdlGenel.GDRow("SELECT count(*) FROM sys.triggers WHERE object_id = OBJECT_ID(N'[dbo].[okc_tespit]')", mdlGenel.conn(False))
@@ -298,15 +298,15 @@ Public Class mdlAyar
                 "   AFTER insert " & vbCr & _
                 " AS " & vbCr & _
                 " BEGIN " & vbCr & _
-                " insert into ntbl_okc_kayit " & vbCr & _
+                " insert into belvonix_okc_kayit " & vbCr & _
                 " select '',nAlisVerisID,nKasaNo,0,null,null,null,0,null,sHareketTipi from inserted where lMalBedeli>0 " & vbCr & _
                 " SET NOCOUNT ON;" & vbCr & _
                 " END ", mdlGenel.conn(False))
         End If
         dr = Nothing
 
-        mdlGenel.Sorgu(" IF  NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[ntbl_okc_KKOdeme]') AND type in (N'U')) " & _
-                       " CREATE TABLE [dbo].[ntbl_okc_KKOdeme](  " & _
+        mdlGenel.Sorgu(" IF  NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[belvonix_okc_KKOdeme]') AND type in (N'U')) " & _
+                       " CREATE TABLE [dbo].[belvonix_okc_KKOdeme](  " & _
                        "	[nAlisverisID] [char](20) NOT NULL, " & _
                        "		[nOdemeID] [char](20) NOT NULL,  " & _
                        "	[BatchNo] [nvarchar](50) NULL, " & _

@@ -1,0 +1,2 @@
+Public Class frmTest
+End Class
