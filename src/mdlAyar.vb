@@ -164,7 +164,7 @@ Public Class mdlAyar
         If mdlGenel.KontAyar.Kullanici = "" Then mdlGenel.KontAyar.Kullanici = Crypto.Decrypt("mepjvXu9ClrREEpmvg+Qeg==", "CONFIG_ENCRYPTION_KEY")
         If mdlGenel.KontAyar.Parola = "" Then mdlGenel.KontAyar.Parola = Crypto.Decrypt("k+LxrhdeU7P8C9vv4FZPXw==", "CONFIG_ENCRYPTION_KEY")
 
-        Using write As XmlWriter = XmlWriter.Create(Application.StartupPath & "\ayarlar\Config.xml")
+        Using write As XmlWriter = XmlWriter.Create(Application.StartupPath & "\ayarlar\config.xml")
 
             write.WriteProcessingInstruction("xml", "version='1.0' encoding='UTF-8'")
 
