@@ -48,6 +48,7 @@ Module mdlGenel
 
     Public Function GDTable(ByVal sql As String, ByVal cnn As SqlClient.SqlConnection) As DataTable
         Dim dt As New DataTable
+        If cnn.DataSource = "" Then Return Nothing
         Try
             cnn.Open()
             Using da As New SqlClient.SqlDataAdapter(sql, cnn)
@@ -69,6 +70,7 @@ Module mdlGenel
     End Function
 
     Public Sub Sorgu(ByVal sql As String, ByVal cnn As SqlClient.SqlConnection)
+        If cnn.DataSource = "" Then Return
         Try
             cnn.Open()
             Using cmd As New SqlClient.SqlCommand(sql, cnn)
