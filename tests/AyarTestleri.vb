@@ -1,8 +1,4 @@
 Public Class AyarTestleri
-    Private Function ConfigMetni() As String
-        Return File.ReadAllText(Path.Combine(Application.StartupPath, "ayarlar", "config.xml"))
-    End Function
-
     <Fact>
     Sub Ayarlar_yazilip_okununca_ayni_kalir_parola_acik_yazilmaz()
         Calistir(Sub()

@@ -54,6 +54,10 @@ Module Ekran
         Return Sub(f) f.DialogResult = DialogResult.Yes
     End Function
 
+    Public Function ConfigMetni() As String
+        Return File.ReadAllText(Path.Combine(Application.StartupPath, "ayarlar", "config.xml"))
+    End Function
+
     ' The main window, loaded on the UI thread by the program's own default instance in a folder with no
     ' settings; then the SQL Server stand-in is started once and the program's tables are made in it.
     Public Function Pencere() As FormTray
@@ -62,7 +66,7 @@ Module Ekran
             If Directory.Exists(Path.Combine(Application.StartupPath, "ayarlar")) Then Directory.Delete(Path.Combine(Application.StartupPath, "ayarlar"), True)
             mdlAyar.WebPath = "http://127.0.0.1:1/quasaFen"
             f.Show()
-            IlkConfig = File.ReadAllText(Path.Combine(Application.StartupPath, "ayarlar", "config.xml"))
+            IlkConfig = ConfigMetni()
             Bekle(Function() f.TimerOku.Enabled)
             Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
             l.Start()
@@ -136,15 +140,7 @@ Module Ekran
 
     ' The ERP's side: rows written straight into the stand-in's SQLite file, as the ERP would add them.
     Public Sub Yaz(ByVal tablo As String, ParamArray degerler() As Object)
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & dbDosya)
-            c.Open()
-            Dim cmd = c.CreateCommand()
-            cmd.CommandText = "insert into " & tablo & " values (" & String.Join(",", Enumerable.Range(0, degerler.Length).Select(Function(i) "@p" & i)) & ")"
-            For i = 0 To degerler.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, degerler(i))
-            Next
-            cmd.ExecuteNonQuery()
-        End Using
+        Oku("insert into " & tablo & " values (" & String.Join(",", Enumerable.Range(0, degerler.Length).Select(Function(i) "@p" & i)) & ")", degerler)
     End Sub
 
     Public Function Oku(ByVal sql As String, ParamArray degerler() As Object) As DataTable
