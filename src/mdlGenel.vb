@@ -47,8 +47,8 @@ Module mdlGenel
     End Function
 
     Public Function GDTable(ByVal sql As String, ByVal cnn As SqlClient.SqlConnection) As DataTable
-        Dim dt As New DataTable
         If cnn.DataSource = "" Then Return Nothing
+        Dim dt As New DataTable
         Try
             cnn.Open()
             Using da As New SqlClient.SqlDataAdapter(sql, cnn)
