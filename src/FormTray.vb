@@ -416,6 +416,7 @@ NakitOdeme:
                                         Select Case MsgBox("Kredi kart işlemi tamamlanamadı. Yeniden denemek için EVET'i, Nakit devam etmek için HAYIR'ı, İptal etmek için İPTAL'i seçiniz.", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal, "Ödeme Tamamlanmadı")
                                             Case MsgBoxResult.Cancel
                                                 dll.cancelFR()
+                                                FisIptalEdildi = True
                                                 Exit Do
                                             Case MsgBoxResult.Yes
 

@@ -75,6 +75,30 @@ Public Class DokumTestleri
     End Sub
 
     <Fact>
+    Sub Reddedilen_kart_iptal_secilince_fis_iptal_edilir_ve_eksik_kalir()
+        Calistir(Sub() Pencere())
+        Hazirla()
+        Environment.SetEnvironmentVariable("OKC_KART_RED", "1")
+        Try
+            Satis(7, "FIS", "", 60, "Er", 0, "1:60:1", "K:60")
+            Dim cikti = Yazilan(Sub()
+                                    Dim f = Pencere()
+                                    Yanitla(Sub(m) m.DialogResult = DialogResult.Cancel)
+                                    f.tcMenu.SelectedTab = f.tpOkcIslem
+                                    Bekle(Function() Ekran.Cikti.ToString().Contains("OKC| FIS IPTAL") AndAlso f.TimerOku.Enabled)
+                                    f.tcMenu.SelectedTab = f.tpEksikFis
+                                    Assert.Contains(f.dgv1.Rows.Cast(Of DataGridViewRow), Function(r) CInt(r.Cells("AlisVerisID").Value) = 7)
+                                End Sub)
+            Assert.Contains("OKC| FIS IPTAL", cikti)
+            Dim k = Kayit(7)
+            Assert.Equal(0, CInt(k("Tamamlandi")))
+            Assert.True(IsDBNull(k("FisNo")))
+        Finally
+            Environment.SetEnvironmentVariable("OKC_KART_RED", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Sub Eksik_belge_listelenir_ve_tekrar_gonderilince_yazdirilir()
         Calistir(Sub()
                      Dim f = Pencere()
