@@ -174,7 +174,7 @@ Partial Class frmAyarGenel
         '
         'chkeArsivmi
         '
-        Me.chkeArsivmi.Location = New System.Drawing.Point(128, 232)
+        Me.chkeArsivmi.Location = New System.Drawing.Point(128, 246)
         Me.chkeArsivmi.Name = "chkeArsivmi"
         Me.chkeArsivmi.Size = New System.Drawing.Size(160, 20)
         Me.chkeArsivmi.TabIndex = 9
@@ -183,7 +183,7 @@ Partial Class frmAyarGenel
         '
         'chkIskontoGorunmesin
         '
-        Me.chkIskontoGorunmesin.Location = New System.Drawing.Point(128, 256)
+        Me.chkIskontoGorunmesin.Location = New System.Drawing.Point(128, 270)
         Me.chkIskontoGorunmesin.Name = "chkIskontoGorunmesin"
         Me.chkIskontoGorunmesin.Size = New System.Drawing.Size(160, 20)
         Me.chkIskontoGorunmesin.TabIndex = 10
@@ -192,7 +192,7 @@ Partial Class frmAyarGenel
         '
         'chkWindowsBaslangic
         '
-        Me.chkWindowsBaslangic.Location = New System.Drawing.Point(128, 280)
+        Me.chkWindowsBaslangic.Location = New System.Drawing.Point(128, 294)
         Me.chkWindowsBaslangic.Name = "chkWindowsBaslangic"
         Me.chkWindowsBaslangic.Size = New System.Drawing.Size(160, 20)
         Me.chkWindowsBaslangic.TabIndex = 11
@@ -201,7 +201,7 @@ Partial Class frmAyarGenel
         '
         'chkKodVarmi
         '
-        Me.chkKodVarmi.Location = New System.Drawing.Point(128, 304)
+        Me.chkKodVarmi.Location = New System.Drawing.Point(128, 318)
         Me.chkKodVarmi.Name = "chkKodVarmi"
         Me.chkKodVarmi.Size = New System.Drawing.Size(160, 20)
         Me.chkKodVarmi.TabIndex = 12
@@ -210,7 +210,7 @@ Partial Class frmAyarGenel
         '
         'chkAciklamaVarmi
         '
-        Me.chkAciklamaVarmi.Location = New System.Drawing.Point(128, 328)
+        Me.chkAciklamaVarmi.Location = New System.Drawing.Point(128, 342)
         Me.chkAciklamaVarmi.Name = "chkAciklamaVarmi"
         Me.chkAciklamaVarmi.Size = New System.Drawing.Size(160, 20)
         Me.chkAciklamaVarmi.TabIndex = 13
@@ -219,7 +219,7 @@ Partial Class frmAyarGenel
         '
         'chkSinifVarmi
         '
-        Me.chkSinifVarmi.Location = New System.Drawing.Point(128, 352)
+        Me.chkSinifVarmi.Location = New System.Drawing.Point(128, 366)
         Me.chkSinifVarmi.Name = "chkSinifVarmi"
         Me.chkSinifVarmi.Size = New System.Drawing.Size(160, 20)
         Me.chkSinifVarmi.TabIndex = 14
@@ -228,7 +228,7 @@ Partial Class frmAyarGenel
         '
         'btnKaydet
         '
-        Me.btnKaydet.Location = New System.Drawing.Point(188, 384)
+        Me.btnKaydet.Location = New System.Drawing.Point(188, 398)
         Me.btnKaydet.Name = "btnKaydet"
         Me.btnKaydet.Size = New System.Drawing.Size(100, 28)
         Me.btnKaydet.TabIndex = 15
@@ -239,7 +239,7 @@ Partial Class frmAyarGenel
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(300, 424)
+        Me.ClientSize = New System.Drawing.Size(300, 438)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label3)
