@@ -6,10 +6,7 @@ Module mdlGenel
         Public Parola As String = ""
     End Class
     Public Class ErpAyarlari
-        Public Sunucu As String = ""
-        Public Veritabani As String = ""
-        Public Kullanici As String = ""
-        Public Parola As String = ""
+        Inherits KontrolAyarlari
         Public FisTipi As String = ""
         Public KasaKodu As String = ""
         Public FaturaTipi As String = ""
@@ -37,13 +34,8 @@ Module mdlGenel
     Public Yazici As String = ""
 
     Public Function conn(ByVal Kontrol As Boolean) As SqlClient.SqlConnection
-        Dim cnn As New SqlClient.SqlConnection
-        If Kontrol Then
-            cnn.ConnectionString = "Server=" + KontAyar.Sunucu + ";Database=" + KontAyar.Veritabani + ";User Id=" + KontAyar.Kullanici + ";Password=" + KontAyar.Parola + ";Connect Timeout=600;"
-        Else
-            cnn.ConnectionString = "Server=" + ErpAyar.Sunucu + ";Database=" + ErpAyar.Veritabani + ";User Id=" + ErpAyar.Kullanici + ";Password=" + ErpAyar.Parola + ";Connect Timeout=600;"
-        End If
-        Return cnn
+        Dim a As KontrolAyarlari = If(Kontrol, KontAyar, ErpAyar)
+        Return New SqlClient.SqlConnection("Server=" + a.Sunucu + ";Database=" + a.Veritabani + ";User Id=" + a.Kullanici + ";Password=" + a.Parola + ";Connect Timeout=600;")
     End Function
 
     Public Function GDTable(ByVal sql As String, ByVal cnn As SqlClient.SqlConnection) As DataTable
