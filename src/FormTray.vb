@@ -224,7 +224,7 @@ Public Class FormTray
 
                 Dim row3 As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & row1.Item("nMusteriID") & "'", conn(False))
 
-                Dim strNo As String = IIf(Trim(row3.Item("sCuzdanKayitNo")) <> "", Trim(row3.Item("sVergiNo")), Trim(row3.Item("sCuzdanKayitNo")))
+                Dim strNo As String = IIf(Trim(row3.Item("sCuzdanKayitNo")) <> "", Trim(row3.Item("sCuzdanKayitNo")), Trim(row3.Item("sVergiNo")))
                 FaturaAdres = FaturaNoBul(row1.Item("sAlisVerisYapanSoyadi"))
 
                 FaturaAdres = IIf(FaturaAdres = "", row1.Item("lFaturaNo"), FaturaAdres)

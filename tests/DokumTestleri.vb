@@ -25,7 +25,7 @@ Public Class DokumTestleri
         Satis(2, "FIS", "", 1500, "Demir FN:4711", 0, "1:1500:1", "N:1500")
         Dim cikti = Yazdir(2)
         Assert.Contains("OKC| FATURA ACILDI", cikti)
-        Assert.Contains(" 4711 ", cikti)
+        Assert.Contains("OKC| FATURA ACILDI 2026-12-14 1234567890 4711 TIP:1", cikti)
         Assert.DoesNotContain("FIS ACILDI", cikti)
         Assert.Equal("FAT", Oku("select sHareketTipi from tbAlisVeris where nAlisVerisID=2").Rows(0)(0))
         Assert.Equal("FAT", Oku("select sHareketTipi from tbStokFisiDetayi where nAlisVerisID=2").Rows(0)(0))
