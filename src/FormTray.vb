@@ -200,339 +200,346 @@ Public Class FormTray
 
         DokumZamanı = 0
         TimerOku.Enabled = False
-        Dim Expected_as_rcp As Boolean = False
+        Try
+            Dim Expected_as_rcp As Boolean = False
 
-        FisIptalEdildi = False
-        KartTahsilatiYapildimi = False
-        Dim FaturaAdres As String = ""
+            FisIptalEdildi = False
+            KartTahsilatiYapildimi = False
+            Dim FaturaAdres As String = ""
 
-        Dim row1 As DataRow = GDRow("select top 1 *" & _
-                                        ",'' as FTNO " & _
-                                        "from belvonix_okc_kayit WITH (NOLOCK) " & _
-                                        "inner join tbAlisVeris WITH (NOLOCK) on belvonix_okc_kayit.alisverisID=tbAlisVeris.nAlisVerisID " & _
-                                        "  where nKasaNo='" & ErpAyar.KasaKodu & "' and (uniq_num='' " & _
-                                        " or Durum=0)  " & _
-                                        " and upper(rtrim(sHareketTipi)) in('" & _
-                                        UCase(Trim(ErpAyar.FaturaTipi)) & "','" & _
-                                        UCase(Trim(ErpAyar.FisTipi)) & "','" & UCase(Trim(ErpAyar.eFaturaTipi)) & "')", conn(False))
+            Dim row1 As DataRow = GDRow("select top 1 *" & _
+                                            ",'' as FTNO " & _
+                                            "from belvonix_okc_kayit WITH (NOLOCK) " & _
+                                            "inner join tbAlisVeris WITH (NOLOCK) on belvonix_okc_kayit.alisverisID=tbAlisVeris.nAlisVerisID " & _
+                                            "  where nKasaNo='" & ErpAyar.KasaKodu & "' and (uniq_num='' " & _
+                                            " or Durum=0)  " & _
+                                            " and upper(rtrim(sHareketTipi)) in('" & _
+                                            UCase(Trim(ErpAyar.FaturaTipi)) & "','" & _
+                                            UCase(Trim(ErpAyar.FisTipi)) & "','" & UCase(Trim(ErpAyar.eFaturaTipi)) & "')", conn(False))
 
-        If Not IsNothing(row1) Then
+            If Not IsNothing(row1) Then
 
-            If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FaturaTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.eFaturaTipi)) Then
+                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FaturaTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.eFaturaTipi)) Then
 
-                Dim row2 As DataRow = GDRow("select * from tbKasiyer WITH (NOLOCK) where sKasiyerRumuzu='" & row1.Item("sKasiyerRumuzu") & "'", conn(False))
+                    Dim row2 As DataRow = GDRow("select * from tbKasiyer WITH (NOLOCK) where sKasiyerRumuzu='" & row1.Item("sKasiyerRumuzu") & "'", conn(False))
 
-                Dim row3 As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & row1.Item("nMusteriID") & "'", conn(False))
+                    Dim row3 As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & row1.Item("nMusteriID") & "'", conn(False))
 
-                Dim strNo As String = IIf(Trim(row3.Item("sCuzdanKayitNo")) <> "", Trim(row3.Item("sCuzdanKayitNo")), Trim(row3.Item("sVergiNo")))
-                FaturaAdres = FaturaNoBul(row1.Item("sAlisVerisYapanSoyadi"))
+                    Dim strNo As String = IIf(Trim(row3.Item("sCuzdanKayitNo")) <> "", Trim(row3.Item("sCuzdanKayitNo")), Trim(row3.Item("sVergiNo")))
+                    FaturaAdres = FaturaNoBul(row1.Item("sAlisVerisYapanSoyadi"))
 
-                FaturaAdres = IIf(FaturaAdres = "", row1.Item("lFaturaNo"), FaturaAdres)
-                lblDurum.Text = "Belge Yazdırılıyor..."
-                lblDurum.BackColor = Color.DarkCyan
-                lblDurum.ForeColor = Color.White
-
-                If row1.Item("lNetTutar") > ErpAyar.FisLimit Then
-                    row1.Item("sHareketTipi") = RTrim(ErpAyar.FaturaTipi)
-                    Sorgu("update tbAlisVeris Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-                    Sorgu("update tbStokFisiDetayi Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-
-                End If
-
-
-                Dim uniq_num As String = ""
-                uniq_num = dll.GenerateNewUnqNum()
-
-
-                Select Case UCase(RTrim(row1.Item("sHareketTipi")))
-                    Case ErpAyar.FisTipi
-                        Try
-                            dll.setUnqNum(uniq_num)
-
-                            Dim Srn As Integer = dll.openReceipt(1, Expected_as_rcp)
-
-                        Catch ex As Exception
-                            lblDurum.Text = ex.Message
-                        End Try
-
-                    Case ErpAyar.FaturaTipi
-                        Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
-                        Dim FaturaTurNo As Integer = IIf(ErpAyar.eArsivmi = True, "3", "1")
-                        Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, "1", "2")
-
-                        Try
-                            dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
-                        Catch ex As Exception
-                            lblDurum.Text = ex.Message
-                        End Try
-
-                    Case ErpAyar.eFaturaTipi
-                        Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
-                        Dim FaturaTurNo As Integer = CInt("2")
-                        Dim IslemNo As Integer = CInt("1")
-                        Try
-                            dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
-                        Catch ex As Exception
-                            lblDurum.Text = ex.Message
-                        End Try
-                End Select
-                dll.setOperatorName(row2.Item("sAdi") & " " & row2.Item("sSoyadi"))
-                Sorgu("update belvonix_okc_kayit set uniq_num='" & uniq_num & "', Durum=1, KasaKodu ='" & row1.Item("nKasaNo") & "'" & " where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-
-
-                Dim odeme_tbl As DataTable
-
-                Dim sinifSorguKisim As String = ",'' as sinifAdi"
-
-                If Len(Trim(FisUrunBilg.StokSinifi)) > 0 Then
-                    Dim SinifNo As Integer = CInt(Mid(Trim(FisUrunBilg.StokSinifi), Len(Trim(FisUrunBilg.StokSinifi)) - 1, 2))
-
-                    sinifSorguKisim = ",(select sAciklama from tbSSinif" & SinifNo & " WITH (NOLOCK) where sSinifKodu=tbStokSinifi.sSinifKodu" & SinifNo & ") as SinifAdi"
-
-                End If
-
-
-                If Trim(row1.Item("sFisTipi")) = "SK" Or Trim(row1.Item("sFisTipi")) = "SP" Then
-                    odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbAlisVerisSiparis WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbAlisVerisSiparis.nStokID=tbStok.nStokID " & _
-                                        " and tbAlisVerisSiparis.nStokID=tbStokSinifi.nStokID " & _
-                                        "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-
-                    If Not IsNothing(odeme_tbl) Then
-                        For Each rowT As DataRow In odeme_tbl.Rows
-                            Dim FaturaAciklmaSatiri As String = ""
-
-                            If FisUrunBilg.KodVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
-                            End If
-                            If FisUrunBilg.AciklamaVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
-                            End If
-                            If FisUrunBilg.SinifVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
-                            End If
-
-
-                            If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(Trim(ErpAyar.FisTipi)) Then
-                                If ErpAyar.IskontoGorunmesin Then
-
-                                    dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
-
-                                Else
-                                    dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lBrutFiyat")), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
-                                End If
-
-                            Else
-
-                                dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
-
-                            End If
-
-                            dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
-                        Next
-                    End If
-                Else
-                    odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbStokFisiDetayi WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbStokFisiDetayi.nStokID=tbStok.nStokID " & _
-                                       " and tbStokFisiDetayi.nStokID=tbStokSinifi.nStokID " & _
-                                       "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-
-                    If Not IsNothing(odeme_tbl) Then
-                        For Each rowT As DataRow In odeme_tbl.Rows
-                            Dim FaturaAciklmaSatiri As String = ""
-
-                            If FisUrunBilg.KodVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
-                            End If
-                            If FisUrunBilg.AciklamaVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
-                            End If
-                            If FisUrunBilg.SinifVarmi Then
-                                FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
-                            End If
-
-                            If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
-                                If ErpAyar.IskontoGorunmesin Then
-
-
-                                    dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
-                                Else
-                                    dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lBrutFiyat")), Decimal.Parse(rowT.Item("lCikisMiktar1")))
-                                End If
-                            Else
-
-                                dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
-                            End If
-
-                            dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
-                        Next
-                    End If
-                End If
-                If ErpAyar.IskontoGorunmesin = False Then
-                    If row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari") > 0 Then
-                        If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
-                            dll.DiscountAddition(0, "İSK", Decimal.Parse(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")), False, True)
-                        End If
-                        dll.LCD_WRITE("IND: " & str2dec(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")))
-
-                    End If
-                End If
-                dll.LCD_WRITE("TOPLAM:" & str2dec(row1.Item("lNetTutar")))
-
-                Dim odeme_tbl5 As DataTable = GDTable("select * from tbOdeme WITH (NOLOCK), tbKasiyer WITH (NOLOCK), tbOdemeSekli  WITH (NOLOCK) where tbOdeme.sOdemeSekli=tbOdemeSekli.sOdemeSekli " & _
-                                          " and tbOdeme.sKasiyerRumuzu=tbKasiyer.sKasiyerRumuzu " & _
-                                          " and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'" & _
-                                          " order by case nOdemeTipi when 2 then 9999 else nOdemeTipi end", conn(False))
-
-                If odeme_tbl5.Rows.Count > 0 Then
-
-                    For Each rowOdeme As DataRow In odeme_tbl5.Rows
-                        Select Case rowOdeme.Item("nOdemeTipi")
-                            Case 1
-NakitOdeme:
-                                If row1.Item("lNetTutar") = rowOdeme.Item("lOdemeTutar") Then
-
-                                    dll.payInCash(Decimal.Parse(row1.Item("lNetTutar")))
-
-                                    ToplamOdemeTutari += row1.Item("lNetTutar")
-
-                                Else
-                                    dll.payInCash(Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                                End If
-                            Case 2
-                                Dim cc_info As KrediKartOdemeBilgileri
-
-
-                                Do
-
-                                    dll.set_CreditCardRequest_OnlyCreditCard(False)
-                                    cc_info = New KrediKartOdemeBilgileri()
-
-                                    cc_info = creditCardProcess(rowOdeme.Item("lOdemeTutar"))
-                                    If IsNothing(cc_info.Bank_ID) Or Not IsNothing(cc_info.Bank_Error) Then
-
-                                        dll.LCD_WRITE("ISLEM BASARISIZ")
-
-                                        Select Case MsgBox("Kredi kart işlemi tamamlanamadı. Yeniden denemek için EVET'i, Nakit devam etmek için HAYIR'ı, İptal etmek için İPTAL'i seçiniz.", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal, "Ödeme Tamamlanmadı")
-                                            Case MsgBoxResult.Cancel
-                                                dll.cancelFR()
-                                                FisIptalEdildi = True
-                                                Exit Do
-                                            Case MsgBoxResult.Yes
-
-                                            Case MsgBoxResult.No
-                                                Sorgu("update tbOdeme set sOdemeSekli='N' where nOdemeID='" & Trim(rowOdeme.Item("nOdemeID")) & "'", conn(False))
-                                                GoTo NakitOdeme
-
-                                            Case Else
-                                                Exit Do
-
-                                        End Select
-
-                                    Else
-                                        OdemeKayit(row1.Item("nAlisVerisID"), rowOdeme.Item("nOdemeID"), cc_info)
-                                        ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-                                        Exit Do
-
-                                    End If
-                                Loop
-
-                            Case 3
-                                dll.payInOther(14, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                            Case 4
-                                dll.payInOther(11, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                            Case 5
-                                dll.payInOther(12, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                            Case 6
-                                dll.payInOther(2, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                            Case 7
-                                dll.payInOther(13, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                            Case 8
-                                dll.payInOther(10, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-
-                            Case 9
-                                dll.payInOther(9, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
-                                ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
-
-                        End Select
-                    Next
-                Else
-                    dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar")))
-                    ToplamOdemeTutari += row1.Item("lNetTutar")
-
-                End If
-
-                If row1.Item("lNetTutar") - ToplamOdemeTutari > 0 Then
-
-                    dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar") - ToplamOdemeTutari))
-
-                End If
-
-                Dim ToplamOdeme As Decimal
-
-                Try
-
-                    ToplamOdeme = dll.TSubtotal(True, True, 0D, False)
-
-                Catch ex As Exception
-
-                End Try
-
-                If ToplamOdeme > 0 Then
-
-                    dll.payInCash(Decimal.Parse(ToplamOdeme))
-
-                End If
-
-                For Each itm As String In dll.getStatus()
-                    Select Case itm
-                        Case "[OpenFiscalReceipt][Mali Fis Açik]"
-
-                            dll.PrintText("KASA :" & row1.Item("nKasaNo"), 0)
-                            dll.closeReceipt()
-                    End Select
-
-                Next
-
-                If FisIptalEdildi = False Then
-
-                    Dim lngSrn As UInt32 = 0
-                    Dim lngZnr As UInt32 = 0
-                    Dim lngEku As UInt32 = 0
-                    Dim Skasacari As String = ""
-
-                    Dim XZStr As String = dll.getFiscalInformation(lngSrn, lngZnr, lngEku, Skasacari)
-                    Dim Seri As String = dll.getFactoryNumber()
-
-                    Sorgu("update belvonix_okc_kayit set Durum=1, SeriNo='" & Seri & "', ZRepNo='" & lngZnr + 1 & "', FisNo='" & lngSrn & "', Tamamlandi=1, EkuNo='" & lngEku & "' where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-
-                    lblDurum.Text = "Belge Tamamlandı..."
+                    FaturaAdres = IIf(FaturaAdres = "", row1.Item("lFaturaNo"), FaturaAdres)
+                    lblDurum.Text = "Belge Yazdırılıyor..."
                     lblDurum.BackColor = Color.DarkCyan
                     lblDurum.ForeColor = Color.White
 
+                    If row1.Item("lNetTutar") > ErpAyar.FisLimit Then
+                        row1.Item("sHareketTipi") = RTrim(ErpAyar.FaturaTipi)
+                        Sorgu("update tbAlisVeris Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                        Sorgu("update tbStokFisiDetayi Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+
+                    End If
+
+
+                    Dim uniq_num As String = ""
+                    uniq_num = dll.GenerateNewUnqNum()
+
+
+                    Select Case UCase(RTrim(row1.Item("sHareketTipi")))
+                        Case ErpAyar.FisTipi
+                            Try
+                                dll.setUnqNum(uniq_num)
+
+                                Dim Srn As Integer = dll.openReceipt(1, Expected_as_rcp)
+
+                            Catch ex As Exception
+                                lblDurum.Text = ex.Message
+                            End Try
+
+                        Case ErpAyar.FaturaTipi
+                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
+                            Dim FaturaTurNo As Integer = IIf(ErpAyar.eArsivmi = True, "3", "1")
+                            Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, "1", "2")
+
+                            Try
+                                dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                            Catch ex As Exception
+                                lblDurum.Text = ex.Message
+                            End Try
+
+                        Case ErpAyar.eFaturaTipi
+                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
+                            Dim FaturaTurNo As Integer = CInt("2")
+                            Dim IslemNo As Integer = CInt("1")
+                            Try
+                                dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                            Catch ex As Exception
+                                lblDurum.Text = ex.Message
+                            End Try
+                    End Select
+                    dll.setOperatorName(row2.Item("sAdi") & " " & row2.Item("sSoyadi"))
+                    Sorgu("update belvonix_okc_kayit set uniq_num='" & uniq_num & "', Durum=1, KasaKodu ='" & row1.Item("nKasaNo") & "'" & " where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+
+
+                    Dim odeme_tbl As DataTable
+
+                    Dim sinifSorguKisim As String = ",'' as sinifAdi"
+
+                    If Len(Trim(FisUrunBilg.StokSinifi)) > 0 Then
+                        Dim SinifNo As Integer = CInt(Mid(Trim(FisUrunBilg.StokSinifi), Len(Trim(FisUrunBilg.StokSinifi)) - 1, 2))
+
+                        sinifSorguKisim = ",(select sAciklama from tbSSinif" & SinifNo & " WITH (NOLOCK) where sSinifKodu=tbStokSinifi.sSinifKodu" & SinifNo & ") as SinifAdi"
+
+                    End If
+
+
+                    If Trim(row1.Item("sFisTipi")) = "SK" Or Trim(row1.Item("sFisTipi")) = "SP" Then
+                        odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbAlisVerisSiparis WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbAlisVerisSiparis.nStokID=tbStok.nStokID " & _
+                                            " and tbAlisVerisSiparis.nStokID=tbStokSinifi.nStokID " & _
+                                            "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+
+                        If Not IsNothing(odeme_tbl) Then
+                            For Each rowT As DataRow In odeme_tbl.Rows
+                                Dim FaturaAciklmaSatiri As String = ""
+
+                                If FisUrunBilg.KodVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
+                                End If
+                                If FisUrunBilg.AciklamaVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
+                                End If
+                                If FisUrunBilg.SinifVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
+                                End If
+
+
+                                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(Trim(ErpAyar.FisTipi)) Then
+                                    If ErpAyar.IskontoGorunmesin Then
+
+                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+
+                                    Else
+                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lBrutFiyat")), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+                                    End If
+
+                                Else
+
+                                    dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+
+                                End If
+
+                                dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
+                            Next
+                        End If
+                    Else
+                        odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbStokFisiDetayi WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbStokFisiDetayi.nStokID=tbStok.nStokID " & _
+                                           " and tbStokFisiDetayi.nStokID=tbStokSinifi.nStokID " & _
+                                           "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+
+                        If Not IsNothing(odeme_tbl) Then
+                            For Each rowT As DataRow In odeme_tbl.Rows
+                                Dim FaturaAciklmaSatiri As String = ""
+
+                                If FisUrunBilg.KodVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
+                                End If
+                                If FisUrunBilg.AciklamaVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
+                                End If
+                                If FisUrunBilg.SinifVarmi Then
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
+                                End If
+
+                                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
+                                    If ErpAyar.IskontoGorunmesin Then
+
+
+                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                    Else
+                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lBrutFiyat")), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                    End If
+                                Else
+
+                                    dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                End If
+
+                                dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
+                            Next
+                        End If
+                    End If
+                    If ErpAyar.IskontoGorunmesin = False Then
+                        If row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari") > 0 Then
+                            If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
+                                dll.DiscountAddition(0, "İSK", Decimal.Parse(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")), False, True)
+                            End If
+                            dll.LCD_WRITE("IND: " & str2dec(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")))
+
+                        End If
+                    End If
+                    dll.LCD_WRITE("TOPLAM:" & str2dec(row1.Item("lNetTutar")))
+
+                    Dim odeme_tbl5 As DataTable = GDTable("select * from tbOdeme WITH (NOLOCK), tbKasiyer WITH (NOLOCK), tbOdemeSekli  WITH (NOLOCK) where tbOdeme.sOdemeSekli=tbOdemeSekli.sOdemeSekli " & _
+                                              " and tbOdeme.sKasiyerRumuzu=tbKasiyer.sKasiyerRumuzu " & _
+                                              " and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'" & _
+                                              " order by case nOdemeTipi when 2 then 9999 else nOdemeTipi end", conn(False))
+
+                    If odeme_tbl5.Rows.Count > 0 Then
+
+                        For Each rowOdeme As DataRow In odeme_tbl5.Rows
+                            Select Case rowOdeme.Item("nOdemeTipi")
+                                Case 1
+NakitOdeme:
+                                    If row1.Item("lNetTutar") = rowOdeme.Item("lOdemeTutar") Then
+
+                                        dll.payInCash(Decimal.Parse(row1.Item("lNetTutar")))
+
+                                        ToplamOdemeTutari += row1.Item("lNetTutar")
+
+                                    Else
+                                        dll.payInCash(Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                        ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                    End If
+                                Case 2
+                                    Dim cc_info As KrediKartOdemeBilgileri
+
+
+                                    Do
+
+                                        dll.set_CreditCardRequest_OnlyCreditCard(False)
+                                        cc_info = New KrediKartOdemeBilgileri()
+
+                                        cc_info = creditCardProcess(rowOdeme.Item("lOdemeTutar"))
+                                        If IsNothing(cc_info.Bank_ID) Or Not IsNothing(cc_info.Bank_Error) Then
+
+                                            dll.LCD_WRITE("ISLEM BASARISIZ")
+
+                                            Select Case MsgBox("Kredi kart işlemi tamamlanamadı. Yeniden denemek için EVET'i, Nakit devam etmek için HAYIR'ı, İptal etmek için İPTAL'i seçiniz.", MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel + MsgBoxStyle.SystemModal, "Ödeme Tamamlanmadı")
+                                                Case MsgBoxResult.Cancel
+                                                    dll.cancelFR()
+                                                    FisIptalEdildi = True
+                                                    Exit Do
+                                                Case MsgBoxResult.Yes
+
+                                                Case MsgBoxResult.No
+                                                    Sorgu("update tbOdeme set sOdemeSekli='N' where nOdemeID='" & Trim(rowOdeme.Item("nOdemeID")) & "'", conn(False))
+                                                    GoTo NakitOdeme
+
+                                                Case Else
+                                                    Exit Do
+
+                                            End Select
+
+                                        Else
+                                            OdemeKayit(row1.Item("nAlisVerisID"), rowOdeme.Item("nOdemeID"), cc_info)
+                                            ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+                                            Exit Do
+
+                                        End If
+                                    Loop
+
+                                Case 3
+                                    dll.payInOther(14, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                Case 4
+                                    dll.payInOther(11, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                Case 5
+                                    dll.payInOther(12, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                Case 6
+                                    dll.payInOther(2, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                Case 7
+                                    dll.payInOther(13, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                                Case 8
+                                    dll.payInOther(10, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+
+                                Case 9
+                                    dll.payInOther(9, Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
+                                    ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
+
+                            End Select
+                        Next
+                    Else
+                        dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar")))
+                        ToplamOdemeTutari += row1.Item("lNetTutar")
+
+                    End If
+
+                    If row1.Item("lNetTutar") - ToplamOdemeTutari > 0 Then
+
+                        dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar") - ToplamOdemeTutari))
+
+                    End If
+
+                    Dim ToplamOdeme As Decimal
+
+                    Try
+
+                        ToplamOdeme = dll.TSubtotal(True, True, 0D, False)
+
+                    Catch ex As Exception
+
+                    End Try
+
+                    If ToplamOdeme > 0 Then
+
+                        dll.payInCash(Decimal.Parse(ToplamOdeme))
+
+                    End If
+
+                    For Each itm As String In dll.getStatus()
+                        Select Case itm
+                            Case "[OpenFiscalReceipt][Mali Fis Açik]"
+
+                                dll.PrintText("KASA :" & row1.Item("nKasaNo"), 0)
+                                dll.closeReceipt()
+                        End Select
+
+                    Next
+
+                    If FisIptalEdildi = False Then
+
+                        Dim lngSrn As UInt32 = 0
+                        Dim lngZnr As UInt32 = 0
+                        Dim lngEku As UInt32 = 0
+                        Dim Skasacari As String = ""
+
+                        Dim XZStr As String = dll.getFiscalInformation(lngSrn, lngZnr, lngEku, Skasacari)
+                        Dim Seri As String = dll.getFactoryNumber()
+
+                        Sorgu("update belvonix_okc_kayit set Durum=1, SeriNo='" & Seri & "', ZRepNo='" & lngZnr + 1 & "', FisNo='" & lngSrn & "', Tamamlandi=1, EkuNo='" & lngEku & "' where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+
+                        lblDurum.Text = "Belge Tamamlandı..."
+                        lblDurum.BackColor = Color.DarkCyan
+                        lblDurum.ForeColor = Color.White
+
+                    End If
                 End If
+
+            Else
+
+                lblDurum.Text = "Dokum Yapılacak Belge Yok..."
+                lblDurum.BackColor = Color.DarkCyan
+                lblDurum.ForeColor = Color.White
             End If
 
-        Else
-
-            lblDurum.Text = "Dokum Yapılacak Belge Yok..."
-            lblDurum.BackColor = Color.DarkCyan
-            lblDurum.ForeColor = Color.White
-        End If
-
-        TimerOku.Enabled = True
+        Catch ex As Exception
+            lblDurum.Text = HataSys(ex)
+            lblDurum.BackColor = Color.Red
+            lblDurum.ForeColor = Color.Black
+        Finally
+            TimerOku.Enabled = True
+        End Try
 
     End Sub
     Private Sub OdemeKayit(ByVal nAlisVerisID As String, ByVal nOdemeID As String, ByVal OB As KrediKartOdemeBilgileri)

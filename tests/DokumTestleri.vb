@@ -99,6 +99,23 @@ Public Class DokumTestleri
     End Sub
 
     <Fact>
+    Sub Kasiyeri_bulunmayan_satis_hatayi_gosterir_ve_okuma_surer()
+        Calistir(Sub() Pencere())
+        Hazirla()
+        Oku("delete from tbKasiyer")
+        Satis(8, "FIS", "", 30, "Su", 0, "1:30:1", "N:30")
+        Calistir(Sub()
+                     Dim f = Pencere()
+                     f.tcMenu.SelectedTab = f.tpOkcIslem
+                     Assert.True(Bekle(Function() f.lblDurum.Text.StartsWith("Hata : ")))
+                     Assert.True(Bekle(Function() f.lblDurum.Text.StartsWith("Tamamlanmamış Fiş Var")))
+                     Yaz("tbKasiyer", "K1", "Ayşe", "Kaya")
+                     f.btnFisIptal.PerformClick()
+                 End Sub)
+        Assert.Contains("OKC| FIS KAPANDI", Yazdir(8))
+    End Sub
+
+    <Fact>
     Sub Eksik_belge_listelenir_ve_tekrar_gonderilince_yazdirilir()
         Calistir(Sub()
                      Dim f = Pencere()
