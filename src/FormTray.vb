@@ -93,7 +93,7 @@ Public Class FormTray
                 End If
 
 
-                If gmp3hata = False And (ex.HResult = "-2146232800" Or "-2146233088") Then
+                If gmp3hata = False And (ex.HResult = "-2146232800" Or ex.HResult = "-2146233088") Then
                     If gmp3HataSayisi > 3 Then
                         gmp3HataSayisi = 0
                     Else
