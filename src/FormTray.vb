@@ -836,6 +836,10 @@ NakitOdeme:
             dll.PrintDuplicate()
 
         Catch ex As Exception
+            lblDurum.Text = "Son Fiş yazdırılamadı"
+
+            lblDurum.BackColor = Color.Red
+            lblDurum.ForeColor = Color.Black
 
         End Try
     End Sub
