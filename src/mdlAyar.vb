@@ -1,6 +1,6 @@
 Imports System.Xml
 Public Class mdlAyar
-    Public Shared WebPath As String = "http://napp.example/quasaFen"
+    Public Shared WebPath As String = "https://napp.example/quasaFen"
     Public Shared Function Dosya_indir(ByVal HedefDosya As String) As Boolean
         Application.DoEvents()
         Dosya_indir = False
