@@ -68,9 +68,9 @@ Public Class mdlAyar
             Input(1, eskiVersionlar)
             FileClose(1)
         Catch ex As Exception
-
+            FileClose(1)
         End Try
-        If YeniVersionlar > eskiVersionlar Then
+        If YeniVersionlar <> "" AndAlso (eskiVersionlar = "" OrElse New Version(YeniVersionlar) > New Version(eskiVersionlar)) Then
             Version_Kontrol = True
         End If
     End Function
