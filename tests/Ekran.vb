@@ -93,6 +93,9 @@ Module Ekran
             Next
             Yaz("tbHareketTipi", "FIS", "Perakende Fiş")
         End If
+        ' Under Mono, restoring the window from the tray recreates its handle and runs Load again, which
+        ' reconnects to the register; the register buttons are enabled once TimerConnection sees the connection.
+        Bekle(Function() f.tcMenu.Enabled)
         Return f
     End Function
     Public Port As Integer
