@@ -44,14 +44,16 @@ Public Class OkcTestleri
     <Fact>
     Sub Banka_modu()
         Dim f As FormTray = Nothing
+        Dim durum = ""
         Dim cikti = Yazilan(Sub()
                                 f = Pencere()
                                 f.btnBankaModu.PerformClick()
                                 Bekle(Function() f.WindowState = FormWindowState.Normal, 5)
+                                durum = f.lblDurum.Text
                             End Sub)
         Assert.Contains("BANKA MENUSU", cikti)
         Assert.Equal(FormWindowState.Normal, f.WindowState)
-        Assert.Equal("Bağlantı Kuruldu...", f.lblDurum.Text)
+        Assert.Equal("Bağlantı Kuruldu...", durum)
         Assert.True(f.TimerOku.Enabled)
     End Sub
 End Class
