@@ -156,7 +156,7 @@ Public Class FormTray
         End If
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles TimerConnection.Tick
+    Private Sub TimerConnection_Tick(sender As Object, e As EventArgs) Handles TimerConnection.Tick
         Dim checkstatus As Integer = 0
 
         Try
