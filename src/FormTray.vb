@@ -207,7 +207,7 @@ Public Class FormTray
             KartTahsilatiYapildimi = False
             Dim FaturaAdres As String = ""
 
-            Dim row1 As DataRow = GDRow("select top 1 *" & _
+            Dim rowAlisVeris As DataRow = GDRow("select top 1 *" & _
                                             ",'' as FTNO " & _
                                             "from belvonix_okc_kayit WITH (NOLOCK) " & _
                                             "inner join tbAlisVeris WITH (NOLOCK) on belvonix_okc_kayit.alisverisID=tbAlisVeris.nAlisVerisID " & _
@@ -217,26 +217,26 @@ Public Class FormTray
                                             UCase(Trim(ErpAyar.FaturaTipi)) & "','" & _
                                             UCase(Trim(ErpAyar.FisTipi)) & "','" & UCase(Trim(ErpAyar.eFaturaTipi)) & "')", conn(False))
 
-            If Not IsNothing(row1) Then
+            If Not IsNothing(rowAlisVeris) Then
 
-                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FaturaTipi)) Or UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.eFaturaTipi)) Then
+                If UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Or UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FaturaTipi)) Or UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.eFaturaTipi)) Then
 
-                    Dim row2 As DataRow = GDRow("select * from tbKasiyer WITH (NOLOCK) where sKasiyerRumuzu='" & row1.Item("sKasiyerRumuzu") & "'", conn(False))
+                    Dim rowKasiyer As DataRow = GDRow("select * from tbKasiyer WITH (NOLOCK) where sKasiyerRumuzu='" & rowAlisVeris.Item("sKasiyerRumuzu") & "'", conn(False))
 
-                    Dim row3 As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & row1.Item("nMusteriID") & "'", conn(False))
+                    Dim rowMusteri As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & rowAlisVeris.Item("nMusteriID") & "'", conn(False))
 
-                    Dim strNo As String = IIf(Trim(row3.Item("sCuzdanKayitNo")) <> "", Trim(row3.Item("sCuzdanKayitNo")), Trim(row3.Item("sVergiNo")))
-                    FaturaAdres = FaturaNoBul(row1.Item("sAlisVerisYapanSoyadi"))
+                    Dim strNo As String = IIf(Trim(rowMusteri.Item("sCuzdanKayitNo")) <> "", Trim(rowMusteri.Item("sCuzdanKayitNo")), Trim(rowMusteri.Item("sVergiNo")))
+                    FaturaAdres = FaturaNoBul(rowAlisVeris.Item("sAlisVerisYapanSoyadi"))
 
-                    FaturaAdres = IIf(FaturaAdres = "", row1.Item("lFaturaNo"), FaturaAdres)
+                    FaturaAdres = IIf(FaturaAdres = "", rowAlisVeris.Item("lFaturaNo"), FaturaAdres)
                     lblDurum.Text = "Belge Yazdırılıyor..."
                     lblDurum.BackColor = Color.DarkCyan
                     lblDurum.ForeColor = Color.White
 
-                    If row1.Item("lNetTutar") > ErpAyar.FisLimit Then
-                        row1.Item("sHareketTipi") = RTrim(ErpAyar.FaturaTipi)
-                        Sorgu("update tbAlisVeris Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
-                        Sorgu("update tbStokFisiDetayi Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                    If rowAlisVeris.Item("lNetTutar") > ErpAyar.FisLimit Then
+                        rowAlisVeris.Item("sHareketTipi") = RTrim(ErpAyar.FaturaTipi)
+                        Sorgu("update tbAlisVeris Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
+                        Sorgu("update tbStokFisiDetayi Set sHareketTipi = '" & RTrim(ErpAyar.FaturaTipi) & "' where nAlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
 
                     End If
 
@@ -245,7 +245,7 @@ Public Class FormTray
                     uniq_num = dll.GenerateNewUnqNum()
 
 
-                    Select Case UCase(RTrim(row1.Item("sHareketTipi")))
+                    Select Case UCase(RTrim(rowAlisVeris.Item("sHareketTipi")))
                         Case ErpAyar.FisTipi
                             Try
                                 dll.setUnqNum(uniq_num)
@@ -262,7 +262,7 @@ Public Class FormTray
                             Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, "1", "2")
 
                             Try
-                                dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
                             Catch ex As Exception
                                 lblDurum.Text = ex.Message
                             End Try
@@ -272,16 +272,16 @@ Public Class FormTray
                             Dim FaturaTurNo As Integer = CInt("2")
                             Dim IslemNo As Integer = CInt("1")
                             Try
-                                dll.openInvoice(row1.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
                             Catch ex As Exception
                                 lblDurum.Text = ex.Message
                             End Try
                     End Select
-                    dll.setOperatorName(row2.Item("sAdi") & " " & row2.Item("sSoyadi"))
-                    Sorgu("update belvonix_okc_kayit set uniq_num='" & uniq_num & "', Durum=1, KasaKodu ='" & row1.Item("nKasaNo") & "'" & " where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                    dll.setOperatorName(rowKasiyer.Item("sAdi") & " " & rowKasiyer.Item("sSoyadi"))
+                    Sorgu("update belvonix_okc_kayit set uniq_num='" & uniq_num & "', Durum=1, KasaKodu ='" & rowAlisVeris.Item("nKasaNo") & "'" & " where AlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
 
 
-                    Dim odeme_tbl As DataTable
+                    Dim satir_tbl As DataTable
 
                     Dim sinifSorguKisim As String = ",'' as sinifAdi"
 
@@ -293,107 +293,107 @@ Public Class FormTray
                     End If
 
 
-                    If Trim(row1.Item("sFisTipi")) = "SK" Or Trim(row1.Item("sFisTipi")) = "SP" Then
-                        odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbAlisVerisSiparis WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbAlisVerisSiparis.nStokID=tbStok.nStokID " & _
+                    If Trim(rowAlisVeris.Item("sFisTipi")) = "SK" Or Trim(rowAlisVeris.Item("sFisTipi")) = "SP" Then
+                        satir_tbl = GDTable("select *" & sinifSorguKisim & " from tbAlisVerisSiparis WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbAlisVerisSiparis.nStokID=tbStok.nStokID " & _
                                             " and tbAlisVerisSiparis.nStokID=tbStokSinifi.nStokID " & _
-                                            "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                                            "and nAlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
 
-                        If Not IsNothing(odeme_tbl) Then
-                            For Each rowT As DataRow In odeme_tbl.Rows
+                        If Not IsNothing(satir_tbl) Then
+                            For Each rowSatir As DataRow In satir_tbl.Rows
                                 Dim FaturaAciklmaSatiri As String = ""
 
                                 If FisUrunBilg.KodVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("sKodu"))
                                 End If
                                 If FisUrunBilg.AciklamaVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("sAciklama1"))
                                 End If
                                 If FisUrunBilg.SinifVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("SinifAdi"))
                                 End If
 
 
-                                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(Trim(ErpAyar.FisTipi)) Then
+                                If UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(Trim(ErpAyar.FisTipi)) Then
                                     If ErpAyar.IskontoGorunmesin Then
 
-                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowSatir.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowSatir.Item("lFiyat") * (1 + (rowSatir.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowSatir.Item("lGCMiktar")))
 
                                     Else
-                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lBrutFiyat")), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+                                        dll.SellDep(Convert.ToInt32(KdvGrup(rowSatir.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowSatir.Item("lBrutFiyat")), 129, Decimal.Parse(rowSatir.Item("lGCMiktar")))
                                     End If
 
                                 Else
 
-                                    dll.SellDep(Convert.ToInt32(KdvGrup(rowT.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowT.Item("lFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowT.Item("lGCMiktar")))
+                                    dll.SellDep(Convert.ToInt32(KdvGrup(rowSatir.Item("nKdvOrani"))), FaturaAciklmaSatiri, Decimal.Parse(rowSatir.Item("lFiyat") * (1 + (rowSatir.Item("nKdvOrani") / 100))), 129, Decimal.Parse(rowSatir.Item("lGCMiktar")))
 
                                 End If
 
-                                dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
+                                dll.LCD_WRITE("SATIS :" & rowSatir.Item("lCikisMiktar1") & "x" & str2dec(rowSatir.Item("lBrutFiyat")))
                             Next
                         End If
                     Else
-                        odeme_tbl = GDTable("select *" & sinifSorguKisim & " from tbStokFisiDetayi WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbStokFisiDetayi.nStokID=tbStok.nStokID " & _
+                        satir_tbl = GDTable("select *" & sinifSorguKisim & " from tbStokFisiDetayi WITH (NOLOCK), tbStok WITH (NOLOCK), tbstokSinifi  WITH (NOLOCK) where tbStokFisiDetayi.nStokID=tbStok.nStokID " & _
                                            " and tbStokFisiDetayi.nStokID=tbStokSinifi.nStokID " & _
-                                           "and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                                           "and nAlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
 
-                        If Not IsNothing(odeme_tbl) Then
-                            For Each rowT As DataRow In odeme_tbl.Rows
+                        If Not IsNothing(satir_tbl) Then
+                            For Each rowSatir As DataRow In satir_tbl.Rows
                                 Dim FaturaAciklmaSatiri As String = ""
 
                                 If FisUrunBilg.KodVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sKodu"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("sKodu"))
                                 End If
                                 If FisUrunBilg.AciklamaVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("sAciklama1"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("sAciklama1"))
                                 End If
                                 If FisUrunBilg.SinifVarmi Then
-                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowT.Item("SinifAdi"))
+                                    FaturaAciklmaSatiri = IIf(Len(FaturaAciklmaSatiri) > 0, FaturaAciklmaSatiri & " ", FaturaAciklmaSatiri & "") & Trim(rowSatir.Item("SinifAdi"))
                                 End If
 
-                                If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
+                                If UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
                                     If ErpAyar.IskontoGorunmesin Then
 
 
-                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowSatir.Item("nKdvOrani")), "AD", Decimal.Parse(rowSatir.Item("lCikisFiyat") * (1 + (rowSatir.Item("nKdvOrani") / 100))), Decimal.Parse(rowSatir.Item("lCikisMiktar1")))
                                     Else
-                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lBrutFiyat")), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                        dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowSatir.Item("nKdvOrani")), "AD", Decimal.Parse(rowSatir.Item("lBrutFiyat")), Decimal.Parse(rowSatir.Item("lCikisMiktar1")))
                                     End If
                                 Else
 
-                                    dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowT.Item("nKdvOrani")), "AD", Decimal.Parse(rowT.Item("lCikisFiyat") * (1 + (rowT.Item("nKdvOrani") / 100))), Decimal.Parse(rowT.Item("lCikisMiktar1")))
+                                    dll.SellItem(FaturaAciklmaSatiri, KdvGrup(rowSatir.Item("nKdvOrani")), "AD", Decimal.Parse(rowSatir.Item("lCikisFiyat") * (1 + (rowSatir.Item("nKdvOrani") / 100))), Decimal.Parse(rowSatir.Item("lCikisMiktar1")))
                                 End If
 
-                                dll.LCD_WRITE("SATIS :" & rowT.Item("lCikisMiktar1") & "x" & str2dec(rowT.Item("lBrutFiyat")))
+                                dll.LCD_WRITE("SATIS :" & rowSatir.Item("lCikisMiktar1") & "x" & str2dec(rowSatir.Item("lBrutFiyat")))
                             Next
                         End If
                     End If
                     If ErpAyar.IskontoGorunmesin = False Then
-                        If row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari") > 0 Then
-                            If UCase(RTrim(row1.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
-                                dll.DiscountAddition(0, "İSK", Decimal.Parse(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")), False, True)
+                        If rowAlisVeris.Item("lMalIskontoTutari") + rowAlisVeris.Item("lDipIskontoTutari") > 0 Then
+                            If UCase(RTrim(rowAlisVeris.Item("sHareketTipi"))) = UCase(RTrim(ErpAyar.FisTipi)) Then
+                                dll.DiscountAddition(0, "İSK", Decimal.Parse(rowAlisVeris.Item("lMalIskontoTutari") + rowAlisVeris.Item("lDipIskontoTutari")), False, True)
                             End If
-                            dll.LCD_WRITE("IND: " & str2dec(row1.Item("lMalIskontoTutari") + row1.Item("lDipIskontoTutari")))
+                            dll.LCD_WRITE("IND: " & str2dec(rowAlisVeris.Item("lMalIskontoTutari") + rowAlisVeris.Item("lDipIskontoTutari")))
 
                         End If
                     End If
-                    dll.LCD_WRITE("TOPLAM:" & str2dec(row1.Item("lNetTutar")))
+                    dll.LCD_WRITE("TOPLAM:" & str2dec(rowAlisVeris.Item("lNetTutar")))
 
-                    Dim odeme_tbl5 As DataTable = GDTable("select * from tbOdeme WITH (NOLOCK), tbKasiyer WITH (NOLOCK), tbOdemeSekli  WITH (NOLOCK) where tbOdeme.sOdemeSekli=tbOdemeSekli.sOdemeSekli " & _
+                    Dim odeme_tbl As DataTable = GDTable("select * from tbOdeme WITH (NOLOCK), tbKasiyer WITH (NOLOCK), tbOdemeSekli  WITH (NOLOCK) where tbOdeme.sOdemeSekli=tbOdemeSekli.sOdemeSekli " & _
                                               " and tbOdeme.sKasiyerRumuzu=tbKasiyer.sKasiyerRumuzu " & _
-                                              " and nAlisVerisID='" & row1.Item("nAlisVerisID") & "'" & _
+                                              " and nAlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'" & _
                                               " order by case nOdemeTipi when 2 then 9999 else nOdemeTipi end", conn(False))
 
-                    If odeme_tbl5.Rows.Count > 0 Then
+                    If odeme_tbl.Rows.Count > 0 Then
 
-                        For Each rowOdeme As DataRow In odeme_tbl5.Rows
+                        For Each rowOdeme As DataRow In odeme_tbl.Rows
                             Select Case rowOdeme.Item("nOdemeTipi")
                                 Case 1
 NakitOdeme:
-                                    If row1.Item("lNetTutar") = rowOdeme.Item("lOdemeTutar") Then
+                                    If rowAlisVeris.Item("lNetTutar") = rowOdeme.Item("lOdemeTutar") Then
 
-                                        dll.payInCash(Decimal.Parse(row1.Item("lNetTutar")))
+                                        dll.payInCash(Decimal.Parse(rowAlisVeris.Item("lNetTutar")))
 
-                                        ToplamOdemeTutari += row1.Item("lNetTutar")
+                                        ToplamOdemeTutari += rowAlisVeris.Item("lNetTutar")
 
                                     Else
                                         dll.payInCash(Decimal.Parse(rowOdeme.Item("lOdemeTutar")))
@@ -431,7 +431,7 @@ NakitOdeme:
                                             End Select
 
                                         Else
-                                            OdemeKayit(row1.Item("nAlisVerisID"), rowOdeme.Item("nOdemeID"), cc_info)
+                                            OdemeKayit(rowAlisVeris.Item("nAlisVerisID"), rowOdeme.Item("nOdemeID"), cc_info)
                                             ToplamOdemeTutari += rowOdeme.Item("lOdemeTutar")
                                             Exit Do
 
@@ -470,14 +470,14 @@ NakitOdeme:
                             End Select
                         Next
                     Else
-                        dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar")))
-                        ToplamOdemeTutari += row1.Item("lNetTutar")
+                        dll.payInOther(11, Decimal.Parse(rowAlisVeris.Item("lNetTutar")))
+                        ToplamOdemeTutari += rowAlisVeris.Item("lNetTutar")
 
                     End If
 
-                    If row1.Item("lNetTutar") - ToplamOdemeTutari > 0 Then
+                    If rowAlisVeris.Item("lNetTutar") - ToplamOdemeTutari > 0 Then
 
-                        dll.payInOther(11, Decimal.Parse(row1.Item("lNetTutar") - ToplamOdemeTutari))
+                        dll.payInOther(11, Decimal.Parse(rowAlisVeris.Item("lNetTutar") - ToplamOdemeTutari))
 
                     End If
 
@@ -501,7 +501,7 @@ NakitOdeme:
                         Select Case itm
                             Case "[OpenFiscalReceipt][Mali Fis Açik]"
 
-                                dll.PrintText("KASA :" & row1.Item("nKasaNo"), 0)
+                                dll.PrintText("KASA :" & rowAlisVeris.Item("nKasaNo"), 0)
                                 dll.closeReceipt()
                         End Select
 
@@ -517,7 +517,7 @@ NakitOdeme:
                         Dim XZStr As String = dll.getFiscalInformation(lngSrn, lngZnr, lngEku, Skasacari)
                         Dim Seri As String = dll.getFactoryNumber()
 
-                        Sorgu("update belvonix_okc_kayit set Durum=1, SeriNo='" & Seri & "', ZRepNo='" & lngZnr + 1 & "', FisNo='" & lngSrn & "', Tamamlandi=1, EkuNo='" & lngEku & "' where AlisVerisID='" & row1.Item("nAlisVerisID") & "'", conn(False))
+                        Sorgu("update belvonix_okc_kayit set Durum=1, SeriNo='" & Seri & "', ZRepNo='" & lngZnr + 1 & "', FisNo='" & lngSrn & "', Tamamlandi=1, EkuNo='" & lngEku & "' where AlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
 
                         lblDurum.Text = "Belge Tamamlandı..."
                         lblDurum.BackColor = Color.DarkCyan
