@@ -1,6 +1,4 @@
 Imports System.ComponentModel
-Imports Tremol
-Imports Tremol.FP
 Imports BmsDll4Delphi
 Public Class FormTray
     Public KartTahsilatiYapildimi As Boolean = False
@@ -874,8 +872,6 @@ NakitOdeme:
     Private Sub btnZ_Click(sender As Object, e As EventArgs) Handles btnZ.Click
 
         If (MsgBoxResult.Yes = MsgBox("Günsonu Z Raporunu almak istiyormusunuz?", MsgBoxStyle.YesNo, "Onay")) Then
-            Dim report As ZRepData = Nothing
-
             Try
                 dll.ZReport()
 
