@@ -41,14 +41,6 @@ Public Class FormTray
 
         TimerBank.Enabled = True
 
-        Try
-
-            Dim _msInactiveMinutes As Integer = 59000
-
-        Catch ex As Exception
-            lblDurum.Text = ex.Message
-        End Try
-
         baglanti_bekle()
 
     End Sub
@@ -91,7 +83,7 @@ Public Class FormTray
                 End If
 
 
-                If gmp3hata = False And (ex.HResult = "-2146232800" Or ex.HResult = "-2146233088") Then
+                If gmp3hata = False And (ex.HResult = -2146232800 Or ex.HResult = -2146233088) Then
                     If gmp3HataSayisi > 3 Then
                         gmp3HataSayisi = 0
                     Else
@@ -155,10 +147,8 @@ Public Class FormTray
     End Sub
 
     Private Sub TimerConnection_Tick(sender As Object, e As EventArgs) Handles TimerConnection.Tick
-        Dim checkstatus As Integer = 0
-
         Try
-            checkstatus = dll.checkConnectGMP3CouplingStatus()
+            dll.checkConnectGMP3CouplingStatus()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -239,8 +229,7 @@ Public Class FormTray
                     End If
 
 
-                    Dim uniq_num As String = ""
-                    uniq_num = dll.GenerateNewUnqNum()
+                    Dim uniq_num As String = dll.GenerateNewUnqNum()
 
 
                     Select Case UCase(RTrim(rowAlisVeris.Item("sHareketTipi")))
@@ -248,16 +237,16 @@ Public Class FormTray
                             Try
                                 dll.setUnqNum(uniq_num)
 
-                                Dim Srn As Integer = dll.openReceipt(1, Expected_as_rcp)
+                                dll.openReceipt(1, Expected_as_rcp)
 
                             Catch ex As Exception
                                 lblDurum.Text = ex.Message
                             End Try
 
                         Case ErpAyar.FaturaTipi
-                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
-                            Dim FaturaTurNo As Integer = IIf(ErpAyar.eArsivmi = True, "3", "1")
-                            Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, "1", "2")
+                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, 1, 2)
+                            Dim FaturaTurNo As Integer = IIf(ErpAyar.eArsivmi = True, 3, 1)
+                            Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, 1, 2)
 
                             Try
                                 dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
@@ -266,9 +255,9 @@ Public Class FormTray
                             End Try
 
                         Case ErpAyar.eFaturaTipi
-                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, "1", "2")
-                            Dim FaturaTurNo As Integer = CInt("2")
-                            Dim IslemNo As Integer = CInt("1")
+                            Dim FaturaTipi As Integer = IIf(Len(strNo) = 10, 1, 2)
+                            Dim FaturaTurNo As Integer = 2
+                            Dim IslemNo As Integer = 1
                             Try
                                 dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
                             Catch ex As Exception
@@ -405,8 +394,6 @@ NakitOdeme:
                                     Do
 
                                         dll.set_CreditCardRequest_OnlyCreditCard(False)
-                                        cc_info = New KrediKartOdemeBilgileri()
-
                                         cc_info = creditCardProcess(rowOdeme.Item("lOdemeTutar"))
                                         If IsNothing(cc_info.Bank_ID) Or Not IsNothing(cc_info.Bank_Error) Then
 
@@ -491,7 +478,7 @@ NakitOdeme:
 
                     If ToplamOdeme > 0 Then
 
-                        dll.payInCash(Decimal.Parse(ToplamOdeme))
+                        dll.payInCash(ToplamOdeme)
 
                     End If
 
@@ -512,7 +499,7 @@ NakitOdeme:
                         Dim lngEku As UInt32 = 0
                         Dim Skasacari As String = ""
 
-                        Dim XZStr As String = dll.getFiscalInformation(lngSrn, lngZnr, lngEku, Skasacari)
+                        dll.getFiscalInformation(lngSrn, lngZnr, lngEku, Skasacari)
                         Dim Seri As String = dll.getFactoryNumber()
 
                         Sorgu("update belvonix_okc_kayit set Durum=1, SeriNo='" & Seri & "', ZRepNo='" & lngZnr + 1 & "', FisNo='" & lngSrn & "', Tamamlandi=1, EkuNo='" & lngEku & "' where AlisVerisID='" & rowAlisVeris.Item("nAlisVerisID") & "'", conn(False))
@@ -640,8 +627,7 @@ NakitOdeme:
         dll.set_CreditCardRequest_cardProcessType(processType)
 
         If add_amount = True Then
-            Dim amount As Decimal = Decimal.Parse(Tutar)
-            dll.set_CreditCardRequest_amount(amount)
+            dll.set_CreditCardRequest_amount(Tutar)
         End If
         If add_date_time Then
             dll.set_CreditCardRequest_datetime(Now())
@@ -684,8 +670,7 @@ NakitOdeme:
 
         If add_discount = True Then
 
-            Dim DiscountAmount As Decimal = Decimal.Parse(0)
-            dll.set_CreditCardRequest_discountAmount(DiscountAmount)
+            dll.set_CreditCardRequest_discountAmount(0D)
         End If
 
         dll.set_CreditCardRequest_OnlyCreditCard(False)
@@ -766,7 +751,7 @@ NakitOdeme:
     End Sub
 #End Region
     Function str2dec(s As String) As Decimal
-        Return (Decimal.Parse(s.Replace(Chr(44), Chr(46)), System.Globalization.CultureInfo.InvariantCulture))
+        Return Decimal.Parse(s.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
     End Function
     Function KdvGrup(kdv As Integer)
         Dim Grup As Integer = 0

@@ -9,10 +9,10 @@ Public Class mdlAyar
             wb.DownloadFile(WebPath + "/" + HedefDosya, Application.StartupPath & "\" & HedefDosya)
             Return True
         Catch wex As Net.WebException
-            MessageBox.Show(wex.Message.ToString(), "Info")
+            MessageBox.Show(wex.Message, "Info")
             Return False
         Catch wexx As UriFormatException
-            MessageBox.Show(wexx.Message.ToString(), "Info")
+            MessageBox.Show(wexx.Message, "Info")
             Return False
         End Try
         
@@ -152,9 +152,6 @@ Public Class mdlAyar
         ConfigOlustur()
     End Sub
     Public Shared Sub ConfigOlustur()
-        Dim xml As New XmlWriterSettings
-        xml.Indent = True
-
         If Not My.Computer.FileSystem.DirectoryExists(Application.StartupPath + "\ayarlar") Then
             My.Computer.FileSystem.CreateDirectory(Application.StartupPath + "\ayarlar")
         End If
