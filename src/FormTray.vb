@@ -193,7 +193,7 @@ Public Class FormTray
 
             FisIptalEdildi = False
             KartTahsilatiYapildimi = False
-            Dim FaturaAdres As String = ""
+            Dim FaturaNo As String = ""
 
             Dim rowAlisVeris As DataRow = GDRow("select top 1 *" & _
                                             ",'' as FTNO " & _
@@ -214,9 +214,9 @@ Public Class FormTray
                     Dim rowMusteri As DataRow = GDRow("select * from tbMusteri WITH (NOLOCK) inner join tbMusteriNufusu WITH (NOLOCK) on tbMusteri.nMusteriID=tbMusteriNufusu.nMusteriID where tbMusteri.nMusteriID='" & rowAlisVeris.Item("nMusteriID") & "'", conn(False))
 
                     Dim strNo As String = IIf(Trim(rowMusteri.Item("sCuzdanKayitNo")) <> "", Trim(rowMusteri.Item("sCuzdanKayitNo")), Trim(rowMusteri.Item("sVergiNo")))
-                    FaturaAdres = FaturaNoBul(rowAlisVeris.Item("sAlisVerisYapanSoyadi"))
+                    FaturaNo = FaturaNoBul(rowAlisVeris.Item("sAlisVerisYapanSoyadi"))
 
-                    FaturaAdres = IIf(FaturaAdres = "", rowAlisVeris.Item("lFaturaNo"), FaturaAdres)
+                    FaturaNo = IIf(FaturaNo = "", rowAlisVeris.Item("lFaturaNo"), FaturaNo)
                     lblDurum.Text = "Belge Yazdırılıyor..."
                     lblDurum.BackColor = Color.DarkCyan
                     lblDurum.ForeColor = Color.White
@@ -249,7 +249,7 @@ Public Class FormTray
                             Dim IslemNo As Integer = IIf(ErpAyar.eArsivmi = True, 1, 2)
 
                             Try
-                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaNo, FaturaTipi, FaturaTurNo, IslemNo)
                             Catch ex As Exception
                                 lblDurum.Text = ex.Message
                             End Try
@@ -259,7 +259,7 @@ Public Class FormTray
                             Dim FaturaTurNo As Integer = 2
                             Dim IslemNo As Integer = 1
                             Try
-                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaAdres, FaturaTipi, FaturaTurNo, IslemNo)
+                                dll.openInvoice(rowAlisVeris.Item("dteFaturaTarihi"), strNo, FaturaNo, FaturaTipi, FaturaTurNo, IslemNo)
                             Catch ex As Exception
                                 lblDurum.Text = ex.Message
                             End Try
